@@ -110,6 +110,47 @@ Public Class DrawSikaku
         End Set
     End Property
 
+    Public Sub New(ByVal igr As Graphics, ByVal ihyoji As Integer)
+        gr = igr
+        G_zenmen_hyoji = ihyoji
+
+        '表示(0:全面 1:1面 2:1面の基準) × 面(0～51) × マス(0～24)
+        ReDim ss(2, 51)
+        ReDim se(2, 51)
+        ReDim sc(2, 51)
+        ReDim suujipos(2, 51, 24, 24)
+        ReDim cellpos(2, 51, 24, 24)
+        ReDim keyctrlpos(2, 51, 24, 24)
+        ReDim fontsize(2)
+        ReDim suujipos_offsetX(2, 1)
+        ReDim suujipos_offsetY(2)
+        ReDim keyctrlpos_offset(2)
+        ReDim gcellsizechanged(2)
+
+        '罫線 (0:細 1:太 2,3:追加中の面)
+        wpen(0) = New Pen(Color.Black, 1)
+        wpen(1) = New Pen(Color.Black, 3)
+        wpen(2) = New Pen(Color.Orange, 1)
+        wpen(3) = New Pen(Color.Orange, 3)
+
+        drawBrush(c_drawBrush_def) = New SolidBrush(Color.Black)
+        drawBrush(c_drawBrush_kakutei) = New SolidBrush(Color.Blue)
+        drawBrush(c_drawBurush_karikakutei) = New SolidBrush(Color.DarkGreen)
+        drawBrush(c_drawBurush_juufuku) = New SolidBrush(Color.Red)
+        drawBrush(c_drawBurush_gray) = New SolidBrush(Color.Gray)
+
+        backBrush(0) = New SolidBrush(Form1.BackColor)
+        backBrush(1) = New SolidBrush(Color.LightYellow)
+
+        drawFormat = New StringFormat()
+
+        'ボタン・ラベルの右、メニューの下に盤を置く
+        s0 = New Point(Form1.Button_next.Right + 8, Form1.MenuStrip1.Bottom + 8)
+
+        cellline_maepos_1st = True
+        DrawInit()
+    End Sub
+
     ''' <summary>
     ''' cellsize_set_proc must run before drawsize_set_proc, because the layout multiplies by cell
     ''' sizes and digit offsets that cellsize_set_proc fills in.
@@ -148,8 +189,8 @@ Public Class DrawSikaku
         ' Finds the largest grid offset, in cells, on each axis. Adding one grid's side length
         ' gives the width and height of the whole layout in cells.
         For i = 0 To gmensuu
-            If dsu.get_menpos(i).X > sianxsum Then sianxsum = dsu.get_menpos(i).X
-            If dsu.get_menpos(i).Y > sianysum Then sianysum = dsu.get_menpos(i).Y
+            If dsu.menpos(i).X > sianxsum Then sianxsum = dsu.menpos(i).X
+            If dsu.menpos(i).Y > sianysum Then sianysum = dsu.menpos(i).Y
         Next
 
         cellsum = dsu.jisuu(0) * dsu.jisuu(1)
@@ -261,8 +302,8 @@ Public Class DrawSikaku
             If fontsize(i) < 5 Then fontsize(i) = 5
             Dim j As Integer
             For j = 0 To gmensuu
-                p1.X = s0.X + dsu.get_menpos(j).X * cellsize(i).Width
-                p1.Y = s0.Y + dsu.get_menpos(j).Y * cellsize(i).Height
+                p1.X = s0.X + dsu.menpos(j).X * cellsize(i).Width
+                p1.Y = s0.Y + dsu.menpos(j).Y * cellsize(i).Height
                 mennaipos_set_proc(i, p1, j)
             Next
         Next
@@ -719,7 +760,7 @@ Public Class DrawSikaku
             Exit Sub
         End If
 
-        If dsu.get_suuji(imen, ix, iy) = 0 Then
+        If dsu.suuji(imen, ix, iy) = 0 Then
             Exit Sub   '描画なし
         End If
 
@@ -733,7 +774,7 @@ Public Class DrawSikaku
             ' Status 1 or 9 colours each digit by its cell status. Status 0 uses brush 1 for all
             ' digits, and the other listed statuses use the default brush.
             Case 1, 9
-                cellstaus = dsu.get_cellstatus(imen, ix, iy)
+                cellstaus = dsu.cellstatus(imen, ix, iy)
 
                 If cellstaus = 1 Then
                     brushidx = 2        '確定
@@ -751,12 +792,12 @@ Public Class DrawSikaku
 
         ' Duplicates are marked only for digits not drawn with the default brush.
         If brushidx <> 0 Then
-            juufukuchk = dsu.get_juufuku(imen, ix, iy)
+            juufukuchk = dsu.juufuku(imen, ix, iy)
             If juufukuchk = True Then brushidx = 3
         End If
 
         '数を描く
-        suuji = dsu.get_suuji(imen, ix, iy)
+        suuji = dsu.suuji(imen, ix, iy)
         ' Numbers of two or more digits use the smaller left inset so they still fit in the cell.
         If suuji.ToString.Length = 1 Then
             Fontwidth = suujipos_offsetX(G_zenmen_hyoji, 0)
@@ -770,7 +811,7 @@ Public Class DrawSikaku
         ' Each digit is drawn over a freshly cleared background, so repeated draws do not pile up.
         suujiclear(imen, ix, iy)
 
-        gr.DrawString(dsu.get_suuji(imen, ix, iy), Fontstr, drawBrush(brushidx), _
+        gr.DrawString(dsu.suuji(imen, ix, iy), Fontstr, drawBrush(brushidx), _
              suujipos(G_zenmen_hyoji, imen, ix, iy).X + Fontwidth, suujipos(G_zenmen_hyoji, imen, ix, iy).Y, drawFormat)
 
     End Sub
@@ -1162,9 +1203,9 @@ Public Class DrawSikaku
     Public Sub TsuikaMenSet(ByVal imousepos As Point)
 
         Dim newmenpos As Point
-        newmenpos.X = gtsuikamencellpos.X + dsu.get_menpos(goyamenidx).X
-        newmenpos.Y = gtsuikamencellpos.Y + dsu.get_menpos(goyamenidx).Y
-        dsu.set_menpos(gmensuu, newmenpos)
+        newmenpos.X = gtsuikamencellpos.X + dsu.menpos(goyamenidx).X
+        newmenpos.Y = gtsuikamencellpos.Y + dsu.menpos(goyamenidx).Y
+        dsu.menpos(gmensuu) = newmenpos
         cellsize_set_proc()
         drawsize_set_proc()
         gmentsuikacyuflg = False

@@ -106,7 +106,7 @@ Public Class Form1
                 If fi = 0 Then
                     fi = 9
                 End If
-                dsu.set_suuji(0, fx, fy, fi)
+                dsu.suuji(0, fx, fy) = fi
             Next
         Next
 
@@ -301,7 +301,7 @@ Public Class Form1
         Dim fc As Point
 
         fc = dgr.currentcell
-        dsu.set_suuji(fc.X, fc.Y, isuu)
+        dsu.suuji(fc.X, fc.Y) = isuu
         If U_key1.hyouji Then
             U_key1.MeHide()
         End If
@@ -519,9 +519,9 @@ Public Class Form1
         Dim fsuu As Integer
         Dim fi As Integer
 
-        fyobisuu = dsu.get_suuji(dgr.currentcell.X, dgr.currentcell.Y)
+        fyobisuu = dsu.suuji(dgr.currentcell.X, dgr.currentcell.Y)
         gcyuukan_suuji = 0
-        U_key1.Location = dgr.get_keylocation(dgr.currentcell.X, dgr.currentcell.Y)
+        U_key1.Location = dgr.keylocation(dgr.currentcell.X, dgr.currentcell.Y)
         U_key1.proccell = dgr.currentcell
         U_key1.hyouji = True
         ' U_key1 is expected to hold at least 25 controls. Index i is the button for digit i+1, as
@@ -711,7 +711,7 @@ Public Class Form1
 
         keycontrol_close()
         fp = dsu.kakutei_suu_set_proc()
-        dsu.set_suuji(fp(0), fp(1), fp(2), fp(3))
+        dsu.suuji(fp(0), fp(1), fp(2)) = fp(3)
     End Sub
 
 
@@ -958,6 +958,49 @@ Public Class Form1
         menu_ctrl_proc(0)
         Label_keikoku.Visible = False
         dgr.Draw()
+        g_kousin = False
+    End Sub
+
+    ''' <summary>
+    ''' Starts a new puzzle: one empty board of the current size in the whole view, status 0.
+    ''' </summary>
+    Private Sub 作成ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim frreturn As Object
+
+        keycontrol_close()
+
+        If g_kousin = True Then
+            frreturn = MsgBox("現在の状態を保存しますか？", MsgBoxStyle.YesNoCancel)
+
+            Select Case frreturn
+                Case MsgBoxResult.Yes
+                    savefile("", "")
+                Case MsgBoxResult.No
+                Case MsgBoxResult.Cancel
+                    Return
+            End Select
+        End If
+
+        '追加途中の面は取り消す
+        If gmentsukuri_step = 1 Then
+            dgr.MenDeleteTsuika()
+            gmentsukuri_step = 0
+        End If
+        面追加ToolStripMenuItem.Checked = False
+
+        dsu.init()
+        gmensuu = 0
+        gcurmen = 0
+        gidomotomen = 0
+        gruiseki_idoryo = New Point(0, 0)
+        G_zenmen_hyoji = 0
+        全画面表示ToolStripMenuItem.Checked = True
+        gfilename = ""
+        dsu.status = 0
+
+        menu_ctrl_proc(0)
+        Label_keikoku.Visible = False
+        dgr.DrawFileOpen()
         g_kousin = False
     End Sub
 

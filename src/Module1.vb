@@ -59,8 +59,9 @@ Module Module1
     Public Const CkeyCode_space As Integer = Keys.Space
 
     Public Const CkeyCode_Enter As Integer = Keys.Enter
-    Public CkeyCode_suuji() As Object
-    Public CkeyCode_NumPad() As Object
+    Public CkeyCode_suuji() As Object = {Keys.D0, Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7, Keys.D8, Keys.D9}
+    Public CkeyCode_NumPad() As Object = {Keys.NumPad0, Keys.NumPad1, Keys.NumPad2, Keys.NumPad3, Keys.NumPad4, _
+                                          Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9}
 
 
     Private gerrorlogfilename As String

@@ -15,6 +15,13 @@ Public Class suukanri
     Private gcell_lst(1, 81, 81) As System.Drawing.Point
     Private Const c_cell_lst_seg As Integer = 0
 
+    '行・列・ブロックの区分（icell_pos の先頭の添字）
+    Public Enum enmMoveCourse
+        eHorizon = 0
+        eVertical = 1
+        eSegment = 2
+    End Enum
+
     ''' <summary>
     ''' Per grid, index 0 counts empty cells and index n counts cells holding n.
     ''' </summary>
@@ -1196,6 +1203,9 @@ Public Class suukanri
                 End If
             Next
 
+            ichk = kakutei_edit31(imen, enmMoveCourse.eVertical, ipos(1), icell_pos)
+            If ichk Then iedit_flg = True
+
         Next
 
         For icell_idx = 0 To gmax_suu - 1
@@ -1212,6 +1222,8 @@ Public Class suukanri
                 End If
             Next
 
+            ichk = kakutei_edit31(imen, enmMoveCourse.eSegment, ipos(2), icell_pos)
+            If ichk Then iedit_flg = True
         Next
 
         If gmensuu <> 0 Then

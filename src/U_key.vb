@@ -100,7 +100,7 @@ Public Class U_key
 	Private Sub suujiset(ByVal isuuji As Integer)
 		Dim oldsuuji As Integer
 
-		oldsuuji = dsu.get_suuji(gproccell.X, gproccell.Y)
+		oldsuuji = dsu.suuji(gproccell.X, gproccell.Y)
 
 		' Clicks do nothing until hyouji is set True, and MeHide sets it back to False.
 		If Not ghyojicyu Then
@@ -114,9 +114,9 @@ Public Class U_key
 		Me.Hide()
 		' Pressing the number the cell already holds clears the cell to 0.
 		If oldsuuji = isuuji Then
-			dsu.set_suuji(gproccell.X, gproccell.Y, 0)
+			dsu.suuji(gproccell.X, gproccell.Y) = 0
 		Else
-			dsu.set_suuji(gproccell.X, gproccell.Y, isuuji)
+			dsu.suuji(gproccell.X, gproccell.Y) = isuuji
 		End If
 
 		MeHide()

@@ -111,8 +111,8 @@ Public Class eFile
         omsg &= dsu.jisuu(1) & c_delimiter
         omsg &= nmen & c_delimiter
         For fi = 0 To gmensuu
-            omsg &= dsu.get_menpos(fi).X & c_delimiter
-            omsg &= dsu.get_menpos(fi).Y & c_delimiter
+            omsg &= dsu.menpos(fi).X & c_delimiter
+            omsg &= dsu.menpos(fi).Y & c_delimiter
         Next
 
         For fi = 0 To gmensuu
@@ -120,7 +120,7 @@ Public Class eFile
             ' only when maxsuu equals jisuu(0) times jisuu(1).
             For fj = 0 To dsu.maxsuu - 1
                 For di = 0 To dsu.maxsuu - 1
-                    omsg &= dsu.get_suuji(fi, fj, di) & c_delimiter
+                    omsg &= dsu.suuji(fi, fj, di) & c_delimiter
                 Next
             Next
         Next
@@ -128,7 +128,7 @@ Public Class eFile
         For fi = 0 To gmensuu
             For fj = 0 To dsu.maxsuu - 1
                 For di = 0 To dsu.maxsuu - 1
-                    omsg &= dsu.get_cellstatus(fi, fj, di) & c_delimiter
+                    omsg &= dsu.cellstatus(fi, fj, di) & c_delimiter
                 Next
             Next
         Next
@@ -324,7 +324,7 @@ Public Class eFile
         dsu.jisuu = dj
         gmensuu = nmen
         For fj = 0 To nmen
-            dsu.set_menpos(fj, pos_tmp(fj))
+            dsu.menpos(fj) = pos_tmp(fj)
         Next
         dsu.suuji = suuji_tmp
         dsu.cellstatus = cellstatus_tmp
@@ -346,8 +346,8 @@ Public Class eFile
         omsg &= nmen & c_delimiter
 
         For fi = 0 To gmensuu
-            omsg &= dsu.get_menpos(fi).X & c_delimiter
-            omsg &= dsu.get_menpos(fi).Y & c_delimiter
+            omsg &= dsu.menpos(fi).X & c_delimiter
+            omsg &= dsu.menpos(fi).Y & c_delimiter
         Next
 
         For fi = 0 To gmensuu
@@ -355,8 +355,8 @@ Public Class eFile
                 For di = 0 To dsu.maxsuu - 1
                     ' Only status-9 cells carry their digit; every other cell becomes an empty
                     ' field.
-                    If dsu.get_cellstatus(fi, fj, di) = 9 Then
-                        omsg &= dsu.get_suuji(fi, fj, di) & c_delimiter
+                    If dsu.cellstatus(fi, fj, di) = 9 Then
+                        omsg &= dsu.suuji(fi, fj, di) & c_delimiter
                     Else
                         omsg &= c_delimiter
                     End If
