@@ -1,0 +1,99 @@
+Public Class HintTests
+
+    Private Shared Sub Givens(ByVal ParamArray ixyv() As Integer)
+        For wi As Integer = 0 To ixyv.Length - 1 Step 3
+            dsu.suuji(0, ixyv(wi), ixyv(wi + 1)) = ixyv(wi + 2)
+        Next
+    End Sub
+
+    Private Shared Function Candidates(ByVal ix As Integer, ByVal iy As Integer) As String
+        Dim wstr As String = ""
+        For wi As Integer = 0 To dsu.maxsuu - 1
+            If dsu(0, ix, iy, wi) Then wstr &= (wi + 1).ToString()
+        Next
+        Return wstr
+    End Function
+
+    <Fact>
+    Public Sub J8_NextButtonPlacesTheForcedNumber()
+        Dim wf As Form1 = NewPuzzle()
+        Gopt_hint_flg = True
+        Givens(0, 0, 1, 1, 0, 2, 2, 0, 3, 3, 0, 4, 4, 0, 5, 5, 0, 6, 6, 0, 7, 7, 0, 8)
+        wf.問題確定ToolStripMenuItem.PerformClick()
+        Assert.True(wf.Button_next.Enabled)
+        Assert.True(wf.確定数字配置ToolStripMenuItem.Enabled)
+        wf.Button_next.PerformClick()
+        Assert.Equal(9, dsu.suuji(0, 8, 0))
+        Assert.Equal(1, dsu.cellstatus(0, 8, 0))
+    End Sub
+
+    <Fact>
+    Public Sub J8_KeypadDarkensNumbersRuledOut()
+        Dim wf As Form1 = NewPuzzle()
+        Gopt_hint_flg = True
+        Givens(0, 0, 1, 4, 1, 2, 1, 4, 3)
+        wf.問題確定ToolStripMenuItem.PerformClick()
+        ClickCell(wf, 0, 1, 1)
+        Assert.Equal(Color.DarkGray, wf.U_key1.Button1.BackColor)
+        Assert.Equal(Color.DarkGray, wf.U_key1.Button2.BackColor)
+        Assert.Equal(Color.DarkGray, wf.U_key1.Button3.BackColor)
+        Assert.Equal(Color.LightGray, wf.U_key1.Button4.BackColor)
+        wf.U_key1.MeHide()
+    End Sub
+
+    <Fact>
+    Public Sub ConfinedPairNarrowsColumnAndBlockCells()
+        ' Column 0: 1 and 2 fit only at rows 0 and 3.
+        NewPuzzle()
+        Givens(4, 1, 1, 7, 1, 2, 5, 2, 2, 7, 2, 1, 3, 4, 1, 6, 4, 2, 3, 5, 2, 6, 5, 1, 1, 7, 1, 2, 8, 2)
+        ' Other numbers make the rest of the column differ, so no equal-set step narrows it.
+        Givens(3, 1, 3, 6, 2, 4, 5, 4, 5, 7, 5, 6, 4, 6, 7, 5, 7, 8, 6, 8, 9)
+        dsu.kakutei_edit_proc()
+        Assert.Equal("12", Candidates(0, 0))
+        Assert.Equal("12", Candidates(0, 3))
+
+        ' Block 0: 1 and 2 fit only at (0, 0) and (1, 1).
+        NewPuzzle()
+        Givens(1, 0, 5, 0, 1, 6, 4, 2, 1, 7, 2, 2, 2, 4, 1, 2, 7, 2)
+        Givens(6, 0, 3, 7, 1, 4, 0, 5, 7, 1, 6, 8)
+        dsu.kakutei_edit_proc()
+        Assert.Equal("12", Candidates(0, 0))
+        Assert.Equal("12", Candidates(1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub DuplicatesAreFoundInRowColumnAndBlock()
+        NewPuzzle()
+        Givens(0, 0, 4, 7, 0, 4)
+        Assert.True(dsu.juufuku_check_proc())
+        Assert.True(dsu.juufuku(0, 0, 0) And dsu.juufuku(0, 7, 0))
+        NewPuzzle()
+        Givens(3, 1, 6, 3, 8, 6)
+        Assert.True(dsu.juufuku(0, 3, 8))
+        NewPuzzle()
+        Givens(3, 3, 9, 5, 5, 9, 8, 8, 8)
+        Assert.True(dsu.juufuku(0, 5, 5))
+        Assert.False(dsu.juufuku(0, 8, 8))
+        dsu.suuji(0, 5, 5) = 0
+        Assert.False(dsu.juufuku_check_proc())
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateAcrossLinkedBoardsIsFound()
+        Dim wf As Form1 = NewPuzzle()
+        wf.面追加ToolStripMenuItem.PerformClick()
+        ClickCell(wf, 0, 8, 4)
+        ClickCell(wf, 0, 8, 4)
+        wf.面追加ToolStripMenuItem.PerformClick()
+        Dim wdx As Integer = dsu.menpos(1).X
+        ' A 7 on board 1's row 0, outside the overlap, clashes with a 7 placed in the overlap.
+        dsu.suuji(1, 8, 0) = 7
+        dsu.suuji(0, 8, 0) = 7
+        Assert.Equal(7, dsu.suuji(1, 8 - wdx, 0))
+        Assert.True(dsu.juufuku(1, 8 - wdx, 0))
+        Assert.True(dsu.juufuku(1, 8, 0))
+        Assert.True(dsu.juufuku_check_proc())
+        wf.面削除ToolStripMenuItem.PerformClick()
+    End Sub
+
+End Class
