@@ -26,6 +26,13 @@ Public Class ViewTests
         Invoke(wf, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, wp.X, wp.Y, 0))
         Assert.Equal(0, G_zenmen_hyoji)
         Assert.True(wf.全画面表示ToolStripMenuItem.Checked)
+        ' Clicks count again once the double-click timer has run out.
+        Dim wwait As Date = Now.AddSeconds(2)
+        While wf.Timer_DblClick.Enabled And Now < wwait
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.False(wf.Timer_DblClick.Enabled)
 
         Dim wsize As Size = wf.Size
         Dim wbefore As Point = dgr.keylocation(8, 8)
