@@ -58,11 +58,8 @@ Public Class EditTests
 
     <Fact>
     Public Sub J5_TwoDigitsOnSixteenNumberBoard()
-        LoadedForm()
-        Dim wf As Form1 = Nothing
         Try
-            dsu.jisuu = New Integer() {4, 4}
-            wf = NewPuzzle()
+            Dim wf As Form1 = NewPuzzleOfSize(4)
             dgr.currentcell = New Point(3, 3)
             dgr.curcell_yuukou = True
             PressKey(wf, Keys.D1)
@@ -74,23 +71,19 @@ Public Class EditTests
             PressKey(wf, Keys.D9)
             Assert.Equal(9, dsu.suuji(0, 3, 3))
         Finally
-            dsu.jisuu = New Integer() {3, 3}
-            NewPuzzle()
+            NewPuzzleOfSize(3)
         End Try
     End Sub
 
     <Fact>
     Public Sub J6_AddedBoardIsLinkedAndDeleted()
         Dim wf As Form1 = NewPuzzle()
-        wf.面追加ToolStripMenuItem.PerformClick()
-        ClickCell(wf, 0, 8, 4)
-        ClickCell(wf, 0, 8, 4)
+        AddBoard(wf)
         Assert.Equal(1, gmensuu)
         Dim wdx As Integer = dsu.menpos(1).X - dsu.menpos(0).X
         Assert.True(wdx > 0 And wdx < 9)
         Assert.Equal(0, dsu.menpos(1).Y)
         Assert.True(wf.面削除ToolStripMenuItem.Enabled)
-        wf.面追加ToolStripMenuItem.PerformClick()
         dsu.suuji(0, 8, 4) = 6
         Assert.Equal(6, dsu.suuji(1, 8 - wdx, 4))
         dsu.suuji(1, 8 - wdx, 4) = 2

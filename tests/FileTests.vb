@@ -3,10 +3,7 @@ Public Class FileTests
     ''' <summary>Two linked boards, confirmed with givens 1 and 4, and an entered 2.</summary>
     Private Shared Function TwoBoardPuzzle() As Form1
         Dim wf As Form1 = NewPuzzle()
-        wf.面追加ToolStripMenuItem.PerformClick()
-        ClickCell(wf, 0, 8, 4)
-        ClickCell(wf, 0, 8, 4)
-        wf.面追加ToolStripMenuItem.PerformClick()
+        AddBoard(wf)
         dsu.suuji(0, 0, 0) = 1
         dsu.suuji(1, 8, 8) = 4
         wf.問題確定ToolStripMenuItem.PerformClick()
@@ -56,18 +53,14 @@ Public Class FileTests
 
     <Fact>
     Public Sub J11_SixteenNumberPuzzleOpensWithHints()
-        LoadedForm()
-        Dim wf As Form1 = Nothing
         Try
-            dsu.jisuu = New Integer() {4, 4}
-            wf = NewPuzzle()
+            Dim wf As Form1 = NewPuzzleOfSize(4)
             Gopt_hint_flg = True
             dsu.suuji(0, 0, 0) = 16
             dsu.suuji(0, 15, 15) = 10
             wf.問題確定ToolStripMenuItem.PerformClick()
             Call New eFile().Save("sixteen.npd", "")
-            dsu.jisuu = New Integer() {3, 3}
-            NewPuzzle()
+            NewPuzzleOfSize(3)
             OpenFile(wf, "sixteen.npd")
             Assert.Equal(16, dsu.maxsuu)
             Assert.Equal(1, dsu.status)
@@ -75,8 +68,7 @@ Public Class FileTests
             Assert.Equal(10, dsu.suuji(0, 15, 15))
             Assert.False(dsu(0, 1, 0, 15))
         Finally
-            dsu.jisuu = New Integer() {3, 3}
-            NewPuzzle()
+            NewPuzzleOfSize(3)
         End Try
     End Sub
 

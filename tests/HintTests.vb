@@ -15,16 +15,21 @@ Public Class HintTests
     End Function
 
     <Fact>
-    Public Sub J8_NextButtonPlacesTheForcedNumber()
+    Public Sub J8_NextButtonsPlaceTheForcedNumbers()
         Dim wf As Form1 = NewPuzzle()
         Gopt_hint_flg = True
+        ' Row 0 lacks only 9 at (8, 0), row 8 only 2 at (0, 8).
         Givens(0, 0, 1, 1, 0, 2, 2, 0, 3, 3, 0, 4, 4, 0, 5, 5, 0, 6, 6, 0, 7, 7, 0, 8)
+        Givens(1, 8, 3, 2, 8, 4, 3, 8, 5, 4, 8, 6, 5, 8, 7, 6, 8, 8, 7, 8, 9, 8, 8, 1)
         wf.問題確定ToolStripMenuItem.PerformClick()
         Assert.True(wf.Button_next.Enabled)
         Assert.True(wf.確定数字配置ToolStripMenuItem.Enabled)
         wf.Button_next.PerformClick()
+        Assert.Equal(2, dsu.suuji(0, 0, 8))
+        Assert.Equal(1, dsu.cellstatus(0, 0, 8))
+        Assert.Equal(0, dsu.suuji(0, 8, 0))
+        wf.Button_nextall.PerformClick()
         Assert.Equal(9, dsu.suuji(0, 8, 0))
-        Assert.Equal(1, dsu.cellstatus(0, 8, 0))
     End Sub
 
     <Fact>
@@ -39,6 +44,36 @@ Public Class HintTests
         Assert.Equal(Color.DarkGray, wf.U_key1.Button3.BackColor)
         Assert.Equal(Color.LightGray, wf.U_key1.Button4.BackColor)
         wf.U_key1.MeHide()
+    End Sub
+
+    <Fact>
+    Public Sub J8_FullCorrectGridCompletesThePuzzle()
+        Dim wf As Form1 = NewPuzzle()
+        For wy As Integer = 0 To 8
+            For wx As Integer = 0 To 8
+                If wx + wy > 0 Then dsu.suuji(0, wx, wy) = (wx + wy * 3 + wy \ 3) Mod 9 + 1
+            Next
+        Next
+        wf.問題確定ToolStripMenuItem.PerformClick()
+        AnswerNextBox(DialogResult.OK)
+        dsu.suuji(0, 0, 0) = 1
+        Assert.Equal(9, dsu.status)
+        Assert.False(wf.Button_next.Enabled)
+        Assert.True(wf.再作成ToolStripMenuItem.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub J7_ContradictoryGivensAreWarnedAbout()
+        Dim wf As Form1 = NewPuzzle()
+        ' (0, 0) has no number left: 1 to 4 in its row, 5 to 8 in its column, 9 in its block.
+        Givens(3, 0, 1, 4, 0, 2, 5, 0, 3, 6, 0, 4, 0, 3, 5, 0, 4, 6, 0, 5, 7, 0, 6, 8, 1, 1, 9)
+        AnswerNextBox(DialogResult.No)
+        wf.問題確定ToolStripMenuItem.PerformClick()
+        Assert.Equal(0, dsu.status)
+        AnswerNextBox(DialogResult.Yes)
+        wf.問題確定ToolStripMenuItem.PerformClick()
+        Assert.Equal(1, dsu.status)
+        Assert.True(wf.Label_keikoku.Visible)
     End Sub
 
     <Fact>
@@ -81,10 +116,7 @@ Public Class HintTests
     <Fact>
     Public Sub DuplicateAcrossLinkedBoardsIsFound()
         Dim wf As Form1 = NewPuzzle()
-        wf.面追加ToolStripMenuItem.PerformClick()
-        ClickCell(wf, 0, 8, 4)
-        ClickCell(wf, 0, 8, 4)
-        wf.面追加ToolStripMenuItem.PerformClick()
+        AddBoard(wf)
         Dim wdx As Integer = dsu.menpos(1).X
         ' A 7 on board 1's row 0, outside the overlap, clashes with a 7 placed in the overlap.
         dsu.suuji(1, 8, 0) = 7

@@ -47,6 +47,21 @@ Module TestEnv
         Return wf
     End Function
 
+    ''' <summary>Starts a new puzzle on a board of iblock × iblock blocks.</summary>
+    Public Function NewPuzzleOfSize(ByVal iblock As Integer) As Form1
+        LoadedForm()
+        dsu.jisuu = New Integer() {iblock, iblock}
+        Return NewPuzzle()
+    End Function
+
+    ''' <summary>Adds a board beside board 0 through 問題 > 面追加 and two clicks at its right edge.</summary>
+    Public Sub AddBoard(ByVal iform As Form1)
+        iform.面追加ToolStripMenuItem.PerformClick()
+        ClickCell(iform, 0, 8, 4)
+        ClickCell(iform, 0, 8, 4)
+        iform.面追加ToolStripMenuItem.PerformClick()
+    End Sub
+
     Public Sub PressKey(ByVal iform As Form, ByVal ikey As Keys)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(iform, New Object() {New KeyEventArgs(ikey)})
     End Sub
