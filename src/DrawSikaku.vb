@@ -144,8 +144,8 @@ Public Class DrawSikaku
 
         drawFormat = New StringFormat()
 
-        'ボタン・ラベルの右、メニューの下に盤を置く
-        s0 = New Point(Form1.Button_next.Right + 8, Form1.MenuStrip1.Bottom + 8)
+        'ボタン・ラベルの右、メニューの下に、最上段のキー(最大5行)が入る間を空けて盤を置く
+        s0 = New Point(Form1.Button_next.Right + 8, Form1.MenuStrip1.Bottom + c_keyheight * 5)
 
         cellline_maepos_1st = True
         DrawInit()

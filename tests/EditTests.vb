@@ -39,6 +39,19 @@ Public Class EditTests
         Invoke(wf, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, wf.ClientSize.Height - 2, 0))
         Invoke(wf, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 2, wf.ClientSize.Height - 2, 0))
         Assert.False(wf.U_key1.hyouji)
+        Try
+            For Each wblock As Integer In {3, 5}
+                wf = NewPuzzleOfSize(wblock)
+                ClickCell(wf, 0, 0, 0)
+                Assert.True(wf.U_key1.hyouji)
+                Assert.Equal(wblock * 21, wf.U_key1.Height)
+                Assert.True(wf.ClientRectangle.Contains(wf.U_key1.Bounds), wf.U_key1.Bounds.ToString())
+                Assert.True(wf.U_key1.Top >= wf.MenuStrip1.Bottom, wf.U_key1.Bounds.ToString())
+                wf.U_key1.MeHide()
+            Next
+        Finally
+            NewPuzzleOfSize(3)
+        End Try
     End Sub
 
     <Fact>

@@ -47,9 +47,9 @@ Module TestEnv
         Return wf
     End Function
 
-    ''' <summary>Starts a new puzzle on a board of iblock × iblock blocks.</summary>
+    ''' <summary>Starts a new puzzle on a board of iblock × iblock blocks, its keypad sized as 開く sizes it.</summary>
     Public Function NewPuzzleOfSize(ByVal iblock As Integer) As Form1
-        LoadedForm()
+        LoadedForm().U_key1.jisuu = New Integer() {iblock, iblock}
         dsu.jisuu = New Integer() {iblock, iblock}
         Return NewPuzzle()
     End Function
