@@ -595,7 +595,7 @@ Public Class DrawSikaku
 
 
             If gareanai_flg = gmaeareanai_flg Then
-                If gareanai_flg = True And gcurcellidx = gmaecellidx Then
+                If gareanai_flg = False Or gcurcellidx = gmaecellidx Then
                     Exit Sub
                 End If
             Else
@@ -673,14 +673,14 @@ Public Class DrawSikaku
     Private Sub drawgyoline(ByVal iprm As Integer, ByVal icurmen As Integer, ByVal icell As Point, ByVal iBrushidx As Integer)
 
         rectdraw(backBrush(iBrushidx), New Point(cellpos(iprm, icurmen, 0, icell.Y)), New Size(drawsize(iprm).Width, cellsize(iprm).Height))
-        drawcursuujiX(icell)
+        drawcursuujiX(icurmen, icell)
 
     End Sub
 
     Private Sub drawretuline(ByVal iprm As Integer, ByVal icurmen As Integer, ByVal icell As Point, ByVal iBrushidx As Integer)
 
         rectdraw(backBrush(iBrushidx), New Point(cellpos(iprm, icurmen, icell.X, 0)), New Size(cellsize(iprm).Width, drawsize(iprm).Height))
-        drawcursuujiY(icell)
+        drawcursuujiY(icurmen, icell)
 
     End Sub
 
@@ -701,25 +701,25 @@ Public Class DrawSikaku
     End Sub
 
     Private Sub drawcursuuji(ByVal ipos As Point)
-        drawcursuujiX(ipos)
-        drawcursuujiY(ipos)
+        drawcursuujiX(gcurmen, ipos)
+        drawcursuujiY(gcurmen, ipos)
         drawcursuujiArea(ipos)
     End Sub
 
-    Private Sub drawcursuujiX(ByVal ipos As Point)
+    Private Sub drawcursuujiX(ByVal imen As Integer, ByVal ipos As Point)
         Dim iX As Integer
 
         For iX = 0 To dsu.maxsuu - 1
-            drawsuuji(gcurmen, iX, ipos.Y)
+            drawsuuji(imen, iX, ipos.Y)
         Next
 
     End Sub
 
-    Private Sub drawcursuujiY(ByVal ipos As Point)
+    Private Sub drawcursuujiY(ByVal imen As Integer, ByVal ipos As Point)
         Dim iY As Integer
 
         For iY = 0 To dsu.maxsuu - 1
-            drawsuuji(gcurmen, ipos.X, iY)
+            drawsuuji(imen, ipos.X, iY)
         Next
 
     End Sub
@@ -813,6 +813,7 @@ Public Class DrawSikaku
 
         gr.DrawString(dsu.suuji(imen, ix, iy), Fontstr, drawBrush(brushidx), _
              suujipos(G_zenmen_hyoji, imen, ix, iy).X + Fontwidth, suujipos(G_zenmen_hyoji, imen, ix, iy).Y, drawFormat)
+        myfont.Dispose()
 
     End Sub
 
@@ -1110,7 +1111,7 @@ Public Class DrawSikaku
         If Xcell > centerx Then
             centerkyori_x = 1
         Else
-            centerkyori_x = cellsuuy - Int(((cellsuuy - 1) * Xcell) / centerx)
+            centerkyori_x = cellsuux - Int(((cellsuux - 1) * Xcell) / centerx)
             If centerkyori_x <= 0 Then
                 centerkyori_x = 1
             ElseIf centerkyori_x >= cellsuux Then
@@ -1122,7 +1123,7 @@ Public Class DrawSikaku
         If Ycell > centery Then
             centerkyori_y = 1
         Else
-            centerkyori_y = cellsuux - Int(((cellsuux - 1) * Ycell) / centery)
+            centerkyori_y = cellsuuy - Int(((cellsuuy - 1) * Ycell) / centery)
             If centerkyori_y <= 0 Then
                 centerkyori_y = 1
             ElseIf centerkyori_y >= cellsuuy Then

@@ -154,6 +154,7 @@ Public Class Form1
                     display_ukey1()
                 Else
                     suuji_set_from_KB(gcyuukan_suuji)
+                    gcyuukan_suuji = 0
                 End If
             End If
         ElseIf fi = CkeyCode_suuji(0) Then
@@ -697,6 +698,7 @@ Public Class Form1
             Dim fr As Object = fsvfile.ShowDialog
             fsfname = fsvfile.FileName
             If fr = DialogResult.OK Then
+                gfilename = fsfname
                 ffile.Save(fsfname, istr)
                 g_kousin = False
             End If

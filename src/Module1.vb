@@ -64,7 +64,7 @@ Module Module1
                                           Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9}
 
 
-    Private gerrorlogfilename As String
+    Private gerrorlogfilename As String = "Error.log"
     Public Sub ErrorLog(ByVal idata As String)
         Dim sw As System.IO.StreamWriter = Nothing
         Dim fs As System.IO.FileStream = Nothing

@@ -1712,6 +1712,7 @@ Public Class suukanri
                                 End If
 
                             Next
+                            If ichk2 Then iedit_flg = True
                         Else
                             ichk2 = False
                         End If
@@ -1723,8 +1724,6 @@ Public Class suukanri
             If ichk2 Then iedit_flg = True
 
         Next
-
-        iedit_flg = False
 
         ' Same two rules as above, with rows and columns swapped.
         For ix = 0 To gmax_suu - 1
@@ -1891,6 +1890,7 @@ Public Class suukanri
                                 End If
 
                             Next
+                            If ichk2 Then iedit_flg = True
                         Else
                             ichk2 = False
                         End If
@@ -2132,7 +2132,8 @@ Public Class suukanri
                         ichk = juufuku_check_cell_proc(imen, ix, iy)
                         If ichk Then jchk = True
                         ' A filled linked cell is also flagged when its partner on the other grid
-                        ' is flagged.
+                        ' is flagged, and flags its partner when it is flagged itself, so the
+                        ' partner is marked even when its grid was checked first.
                         If gkasanari(imen, ix, iy) Then
                             For i = 0 To kcellsuu - 1
                                 If kscell_k(i) = imen And kscell_i(i) = ix And kscell_j(i) = iy Then
@@ -2140,6 +2141,7 @@ Public Class suukanri
                                         gjuufuku(imen, ix, iy) += 1
                                         jchk = True
                                     End If
+                                    If gjuufuku(imen, ix, iy) Then gjuufuku(ktcell_k(i), ktcell_i(i), ktcell_j(i)) += 1
                                 End If
                             Next
                         End If

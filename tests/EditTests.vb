@@ -83,6 +83,11 @@ Public Class EditTests
             Assert.Equal(2, dsu.suuji(0, 3, 3))
             PressKey(wf, Keys.D9)
             Assert.Equal(9, dsu.suuji(0, 3, 3))
+            ' Enter commits a pending 1, so the next digit stands alone.
+            PressKey(wf, Keys.D1)
+            PressKey(wf, Keys.Enter)
+            PressKey(wf, Keys.D2)
+            Assert.Equal(2, dsu.suuji(0, 3, 3))
         Finally
             NewPuzzleOfSize(3)
         End Try

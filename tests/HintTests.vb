@@ -97,6 +97,21 @@ Public Class HintTests
     End Sub
 
     <Fact>
+    Public Sub NumberConfinedToARowOfABlockIsReportedAsAChange()
+        ' 9 fits in block 2 only on row 0, so it leaves row 0 in blocks 0 and 1; no column changes.
+        NewPuzzle()
+        dsu.kakutei_edit_proc()
+        Dim wsuuji As Boolean(,,,) = Field(dsu, "gkakutei_suuji")
+        For wx As Integer = 6 To 8
+            wsuuji(0, wx, 1, 8) = False
+            wsuuji(0, wx, 2, 8) = False
+        Next
+        Assert.True(Invoke(dsu, "kakutei_edit4", 0))
+        Assert.False(wsuuji(0, 0, 0, 8))
+        Assert.True(wsuuji(0, 6, 0, 8))
+    End Sub
+
+    <Fact>
     Public Sub DuplicatesAreFoundInRowColumnAndBlock()
         NewPuzzle()
         Givens(0, 0, 4, 7, 0, 4)
