@@ -91,8 +91,8 @@ Public Class Form1
         ヒント表示ToolStripMenuItem.Checked = Gopt_hint_flg
 
         dsu = New suukanri
-        ' Status 8 makes the menus start in the initial layout.
-        dsu.status = 8
+        ' c_status_init makes the menus start in the initial layout.
+        dsu.status = c_status_init
         dgr = New DrawSikaku(CreateGraphics, 0)
 
         mousemove_1kaiyasumi_flg = False
@@ -315,11 +315,11 @@ Public Class Form1
     ''' </summary>
     Sub menu_ctrl_proc(ByVal istatus As Integer)
         Select Case istatus
-            Case 0
+            Case c_status_mondai
                 menu_ctrl_mondai()
-            Case 1
+            Case c_status_now
                 menu_ctrl_now()
-            Case 9
+            Case c_status_kansei
                 menu_ctrl_kansei()
             Case Else
                 menu_ctrl_init()
@@ -441,13 +441,13 @@ Public Class Form1
         If 面追加ToolStripMenuItem.Checked Then
 
         Else
-            If G_zenmen_hyoji = 0 Then
+            If G_zenmen_hyoji = c_zenmen_hyoji_zenmen Then
                 全画面表示ToolStripMenuItem.Checked = False
-                G_zenmen_hyoji = 1
+                G_zenmen_hyoji = c_zenmen_hyoji_1men
                 dgr.Menhyoji(fpos)                            'n面
             Else
                 全画面表示ToolStripMenuItem.Checked = True
-                G_zenmen_hyoji = 0
+                G_zenmen_hyoji = c_zenmen_hyoji_zenmen
             End If
 
             dgr.Draw()
@@ -468,7 +468,7 @@ Public Class Form1
         gcyuukan_suuji = 0
         fbl = dgr.checkcellpos(G_zenmen_hyoji, ipos)
         '                                     [通常]                           [下の追加面まで表示しているときは]
-        If dsu.status = 0 And 面追加ToolStripMenuItem.Checked Then
+        If dsu.status = c_status_mondai And 面追加ToolStripMenuItem.Checked Then
             If fbl Then
                 If gmentsukuri_step = 0 Then
                     If dgr.TsuikaMenDraw(ipos) Then
@@ -501,7 +501,7 @@ Public Class Form1
                 Else
                     ' In the full view with cells below minimum size no digits are drawn, so the
                     ' keypad is not offered either. Paint uses the same condition.
-                    If G_zenmen_hyoji = 0 And dgr.CellSizeMminFlg Then
+                    If G_zenmen_hyoji = c_zenmen_hyoji_zenmen And dgr.CellSizeMminFlg Then
                     Else
                         display_ukey1()
                     End If
@@ -535,7 +535,7 @@ Public Class Form1
             ' Hints apply only to an empty cell in status 1 with the option on. Buttons for which
             ' dsu(gcurmen, x, y, i) is False are darkened.
             If Gopt_hint_flg Then
-                If dsu.status = 1 Then
+                If dsu.status = c_status_now Then
                     For fi = 0 To 24
                         If Not dsu(gcurmen, dgr.currentcell.X, dgr.currentcell.Y, fi) Then
                             U_key1.Controls.Item(fi).BackColor = Color.DarkGray
@@ -590,7 +590,7 @@ Public Class Form1
 
     Private Sub Form1_Paint(ByVal sender As Object, _
        ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        If G_zenmen_hyoji = 0 And dgr.CellSizeMminFlg Then
+        If G_zenmen_hyoji = c_zenmen_hyoji_zenmen And dgr.CellSizeMminFlg Then
         Else
             dgr.drawsuujiall()
         End If
@@ -744,7 +744,7 @@ Public Class Form1
         keycontrol_close()                          'キー操作時の数字入力画面を消去
 
         ' Both branches can change dsu.warning, so the warning label is refreshed afterwards.
-        If dsu.status = 0 Then
+        If dsu.status = c_status_mondai Then
             dsu.Qclear1st_proc()
         Else
             dsu.Kclear1st_proc()
@@ -799,7 +799,7 @@ Public Class Form1
         keycontrol_close()
 
         Select Case dsu.status
-            Case 0                          '編集中で確定押下
+            Case c_status_mondai                          '編集中で確定押下
                 dsu.Qkakutei_proc()
                 g_kousin = True
                 menu_ctrl_proc(dsu.status)
@@ -809,7 +809,7 @@ Public Class Form1
                 Else
                     Label_keikoku.Visible = False
                 End If
-            Case 1                          '入力中で確定押下
+            Case c_status_now                          '入力中で確定押下
                 dsu.Kkakutei_proc()
         End Select
         dgr.Draw()
@@ -897,8 +897,8 @@ Public Class Form1
         Else
             面追加ToolStripMenuItem.Checked = True
 
-            If G_zenmen_hyoji <> 0 Then
-                G_zenmen_hyoji = 0
+            If G_zenmen_hyoji <> c_zenmen_hyoji_zenmen Then
+                G_zenmen_hyoji = c_zenmen_hyoji_zenmen
                 dgr.Draw()
             End If
         End If
@@ -938,7 +938,7 @@ Public Class Form1
         keycontrol_close()
 
         ' The save prompt is skipped in status 8 and 9. Cancel aborts the re-creation.
-        If dsu.status <> 8 And dsu.status <> 9 Then
+        If dsu.status <> c_status_init And dsu.status <> c_status_kansei Then
             If g_kousin = True Then
                 frreturn = MsgBox("現在の状態を保存しますか？", MsgBoxStyle.YesNoCancel)
 
@@ -955,9 +955,9 @@ Public Class Form1
         dsu.Kclear1st_proc()
         ' Clearing the name makes the next save offer the default name.
         gfilename = ""
-        dsu.status = 0
+        dsu.status = c_status_mondai
 
-        menu_ctrl_proc(0)
+        menu_ctrl_proc(c_status_mondai)
         Label_keikoku.Visible = False
         dgr.Draw()
         g_kousin = False
@@ -995,12 +995,12 @@ Public Class Form1
         gcurmen = 0
         gidomotomen = 0
         gruiseki_idoryo = New Point(0, 0)
-        G_zenmen_hyoji = 0
+        G_zenmen_hyoji = c_zenmen_hyoji_zenmen
         全画面表示ToolStripMenuItem.Checked = True
         gfilename = ""
-        dsu.status = 0
+        dsu.status = c_status_mondai
 
-        menu_ctrl_proc(0)
+        menu_ctrl_proc(c_status_mondai)
         Label_keikoku.Visible = False
         dgr.DrawFileOpen()
         g_kousin = False
@@ -1011,7 +1011,7 @@ Public Class Form1
         ' Deleting a board also cancels any pending placement and returns to the full view.
         gmentsukuri_step = 0
         全画面表示ToolStripMenuItem.Checked = True
-        G_zenmen_hyoji = 0
+        G_zenmen_hyoji = c_zenmen_hyoji_zenmen
         dgr.MenDeleteTsuika()
         dsu.kasanari_tbl_sakuei_proc()
 
@@ -1025,8 +1025,8 @@ Public Class Form1
         Else
             keycontrol_close()
             全画面表示ToolStripMenuItem.Checked = True
-            If G_zenmen_hyoji = 1 Then
-                G_zenmen_hyoji = 0
+            If G_zenmen_hyoji = c_zenmen_hyoji_1men Then
+                G_zenmen_hyoji = c_zenmen_hyoji_zenmen
                 dgr.Draw()
             End If
         End If

@@ -6,9 +6,9 @@ Public Class suukanri
     Private gjisuu() As Integer = New Integer(1) {3, 3}
 
     Private gmax_suu As Integer = 9
-    Private gsuu(51, 81, 81) As Integer  '試作
+    Private gsuu(Cmen_maxsuu, 81, 81) As Integer  '試作
 
-    Private gcellstatus(51, 81, 81) As Integer  '試作
+    Private gcellstatus(Cmen_maxsuu, 81, 81) As Integer  '試作
 
     Private gcellseg_lst(81, 81, 81) As System.Drawing.Point
     Private gcellseg_no(81, 81) As Integer
@@ -25,26 +25,26 @@ Public Class suukanri
     ''' <summary>
     ''' Per grid, index 0 counts empty cells and index n counts cells holding n.
     ''' </summary>
-    Private gzan_suu(51, 81) As Integer
+    Private gzan_suu(Cmen_maxsuu, 81) As Integer
 
-    Private gjuufuku(51, 81, 81) As Integer
-    Private gmen_pos(51) As System.Drawing.Point
+    Private gjuufuku(Cmen_maxsuu, 81, 81) As Integer
+    Private gmen_pos(Cmen_maxsuu) As System.Drawing.Point
 
-    Private gstatus As Integer = 0
+    Private gstatus As Integer = c_status_mondai
 
     ''' <summary>
     ''' Candidate flags per cell, indexed by number minus 1.
     ''' </summary>
-    Private gkakutei_suuji(51, 81, 81, 81) As Boolean
-    Private gkakutei_sucnt(51, 81, 81) As Integer
+    Private gkakutei_suuji(Cmen_maxsuu, 81, 81, 81) As Boolean
+    Private gkakutei_sucnt(Cmen_maxsuu, 81, 81) As Integer
     ''' <summary>
     ''' Working copy of the numbers, with deduced numbers added.
     ''' </summary>
-    Private gkakutei_suu(51, 81, 81) As Integer
+    Private gkakutei_suu(Cmen_maxsuu, 81, 81) As Integer
     Private gkakutei_su_idx(3) As Integer
     Private gkakutei_suari As Boolean
 
-    Private gkasanari(51, 81, 81) As Boolean
+    Private gkasanari(Cmen_maxsuu, 81, 81) As Boolean
     Private kcellsuu As Integer = 0
 
     ''' <summary>
@@ -249,7 +249,7 @@ Public Class suukanri
                 For iy = 0 To 80
                     gsuu(imen, ix, iy) = 0
                     gjuufuku(imen, ix, iy) = 0
-                    gcellstatus(imen, ix, iy) = 0
+                    gcellstatus(imen, ix, iy) = c_cellstatus_mikakutei
                 Next
             Next
             gmen_pos(imen) = wpoint
@@ -277,7 +277,7 @@ Public Class suukanri
             For iy = 0 To 80
                 gsuu(imen, ix, iy) = 0
                 gjuufuku(imen, ix, iy) = 0
-                gcellstatus(imen, ix, iy) = 0
+                gcellstatus(imen, ix, iy) = c_cellstatus_mikakutei
             Next
         Next
 
@@ -315,7 +315,7 @@ Public Class suukanri
                 For iy = 0 To gmax_suu - 1
                     If gsuu(imen, ix, iy) Then
                         gsuu(imen, ix, iy) = 0
-                        gcellstatus(imen, ix, iy) = 0
+                        gcellstatus(imen, ix, iy) = c_cellstatus_mikakutei
                     End If
                 Next
             Next
@@ -342,9 +342,9 @@ Public Class suukanri
             For ix = 0 To gmax_suu - 1
                 For iy = 0 To gmax_suu - 1
                     If gsuu(imen, ix, iy) Then
-                        If gcellstatus(imen, ix, iy) <> 9 Then
+                        If gcellstatus(imen, ix, iy) <> c_cellstatus_mondai Then
                             gsuu(imen, ix, iy) = 0
-                            gcellstatus(imen, ix, iy) = 0
+                            gcellstatus(imen, ix, iy) = c_cellstatus_mikakutei
                         End If
                     End If
                 Next
@@ -369,9 +369,9 @@ Public Class suukanri
             For ix = 0 To gmax_suu - 1
                 For iy = 0 To gmax_suu - 1
                     If gsuu(imen, ix, iy) Then
-                        If gcellstatus(imen, ix, iy) = 1 Then
+                        If gcellstatus(imen, ix, iy) = c_cellstatus_kari Then
                             gsuu(imen, ix, iy) = 0
-                            gcellstatus(imen, ix, iy) = 0
+                            gcellstatus(imen, ix, iy) = c_cellstatus_mikakutei
                         End If
                     End If
                 Next
@@ -394,9 +394,9 @@ Public Class suukanri
             For ix = 0 To gmax_suu - 1
                 For iy = 0 To gmax_suu - 1
                     If gsuu(imen, ix, iy) Then
-                        If gcellstatus(imen, ix, iy) = 1 Then
+                        If gcellstatus(imen, ix, iy) = c_cellstatus_kari Then
                             If gjuufuku(imen, ix, iy) = 0 Then
-                                gcellstatus(imen, ix, iy) = 8
+                                gcellstatus(imen, ix, iy) = c_cellstatus_kakutei
                             End If
                         End If
                     End If
@@ -425,7 +425,7 @@ Public Class suukanri
                             gsuu(imen, ix, iy) = isu
                             gzan_suu(imen, 0) -= 1
                             gzan_suu(imen, isu) += 1
-                            gcellstatus(imen, ix, iy) = 1
+                            gcellstatus(imen, ix, iy) = c_cellstatus_kari
 
                             dgr(imen, ix, iy) = isu
                         End If
@@ -481,7 +481,7 @@ Public Class suukanri
         itmo = gsuu(imen, ix, iy)
         If itmo = isuu Then Return False
         ' Once gstatus is 1, cells marked 9 by status_mondaikakutei_proc refuse new values.
-        If gstatus = 1 And gcellstatus(imen, ix, iy) = 9 Then Return False
+        If gstatus = c_status_now And gcellstatus(imen, ix, iy) = c_cellstatus_mondai Then Return False
 
         gsuu(imen, ix, iy) = isuu
         juufuku_check_proc()
@@ -489,7 +489,7 @@ Public Class suukanri
         ' moves one count from 0 to 5; clearing 5 back to 0 moves it back.
         gzan_suu(imen, itmo) -= 1
         gzan_suu(imen, isuu) += 1
-        gcellstatus(imen, ix, iy) = 1
+        gcellstatus(imen, ix, iy) = c_cellstatus_kari
 
         Return True
     End Function
@@ -504,9 +504,9 @@ Public Class suukanri
 
         ichk = zen_kaitou_check()
         If ichk Then
-            If gstatus = 1 Then
-                gstatus = 9
-                Form1.menu_ctrl_proc(9)
+            If gstatus = c_status_now Then
+                gstatus = c_status_kansei
+                Form1.menu_ctrl_proc(c_status_kansei)
 
                 MsgBox("おめでとうございます！" & vbCrLf & "完成です。")
                 Exit Sub
@@ -515,7 +515,7 @@ Public Class suukanri
 
         If Gopt_hint_flg Then
 
-            If gstatus = 1 Then
+            If gstatus = c_status_now Then
 
                 ichk = kakutei_edit_proc()
 
@@ -2014,7 +2014,7 @@ Public Class suukanri
 
         status_mondaikakutei_proc()
 
-        gstatus = 1
+        gstatus = c_status_now
 
         suu_keisan_proc()
 
@@ -2045,9 +2045,9 @@ Public Class suukanri
             For ix = 0 To gmax_suu - 1
                 For iy = 0 To gmax_suu - 1
                     If gsuu(imen, ix, iy) = 0 Then
-                        gcellstatus(imen, ix, iy) = 0
+                        gcellstatus(imen, ix, iy) = c_cellstatus_mikakutei
                     Else
-                        gcellstatus(imen, ix, iy) = 9
+                        gcellstatus(imen, ix, iy) = c_cellstatus_mondai
                     End If
                 Next
             Next
@@ -2289,9 +2289,9 @@ Public Class suukanri
     Public Function check_status(ByVal istatus As Integer) As Boolean
 
         Select Case istatus
-            Case 0
-            Case 1
-            Case 9
+            Case c_status_mondai
+            Case c_status_now
+            Case c_status_kansei
             Case Else
                 Return False
         End Select
@@ -2311,7 +2311,7 @@ Public Class suukanri
     End Function
 
     Public Function check_mensuu(ByVal imensuu As Integer) As Boolean
-        If imensuu > 51 Or imensuu < 0 Then Return False
+        If imensuu > Cmen_maxsuu Or imensuu < 0 Then Return False
         Return True
     End Function
 
@@ -2320,10 +2320,10 @@ Public Class suukanri
     ''' </summary>
     Public Function check_cellstatus(ByVal icellstatus As Integer) As Boolean
         Select Case icellstatus
-            Case 8
-            Case 1
-            Case 0
-            Case 9
+            Case c_cellstatus_kakutei
+            Case c_cellstatus_kari
+            Case c_cellstatus_mikakutei
+            Case c_cellstatus_mondai
             Case Else
                 Return False
         End Select
@@ -2391,8 +2391,8 @@ Public Class suukanri
         icellsuu = gjisuu(0)
         y_menoffset = gjisuu(1)
 
-        Dim ikakunin_lst1(51) As System.Drawing.Point
-        Dim ikakunin_lst2(51) As System.Drawing.Point
+        Dim ikakunin_lst1(Cmen_maxsuu) As System.Drawing.Point
+        Dim ikakunin_lst2(Cmen_maxsuu) As System.Drawing.Point
 
         kcellsuu = 0
 
