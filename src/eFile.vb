@@ -149,23 +149,23 @@ Public Class eFile
         Dim suuji_tmp(,,) As Integer
         Dim cellstatus_tmp(,,) As Integer
         Dim pos_tmp() As Point
-        Dim zenmin_hyoji_tmp As Integer
+        Dim zenmen_hyoji_tmp As Integer
         Dim curmen_tmp As Integer
         Dim idomoto_tmp As Integer
         ' Parsed values go into these temporaries; dsu and the globals are written only after
         ' every check passes, so any Exit Sub below leaves the loaded puzzle untouched.
-        ReDim suuji_tmp(51, 81, 81)
-        ReDim cellstatus_tmp(51, 81, 81)
-        ReDim pos_tmp(51)
+        ReDim suuji_tmp(Cmen_maxsuu, 81, 81)
+        ReDim cellstatus_tmp(Cmen_maxsuu, 81, 81)
+        ReDim pos_tmp(Cmen_maxsuu)
         'file type
         findex = 0
         Dim ftype As String = ary(findex)
         findex += 1
         'Zenmen_hyoji
         If ary(findex) = "0" Then
-            zenmin_hyoji_tmp = 0
+            zenmen_hyoji_tmp = c_zenmen_hyoji_zenmen
         Else
-            zenmin_hyoji_tmp = 1
+            zenmen_hyoji_tmp = c_zenmen_hyoji_1men
         End If
         findex += 1
         'gcurmen
@@ -228,16 +228,16 @@ Public Class eFile
                             ' mirroring editf_export.
                             If ary(findex) = "" Then
                                 suuji_tmp(fi, fj, di) = 0
-                                cellstatus_tmp(fi, fj, di) = 0
+                                cellstatus_tmp(fi, fj, di) = c_cellstatus_mikakutei
                             Else
                                 suuji_tmp(fi, fj, di) = ary(findex)
                                 If suuji_tmp(fi, fj, di) < 0 Or suuji_tmp(fi, fj, di) > suujisize Then
                                     MsgBox(c_msg_import_error & vbNewLine & "妥当性チェックエラー 数字 " & fi & "," & fj & "," & di & "," & suuji_tmp(fi, fj, di))
-                                    ErrorLog("インポートに失敗しました。" &
+                                    ErrorLog(c_msg_import_error &
                                         " 妥当性チェックエラー 数字 " & fi & "," & fj & "," & di & "," & suuji_tmp(fi, fj, di))
                                     Exit Sub
                                 End If
-                                cellstatus_tmp(fi, fj, di) = 9
+                                cellstatus_tmp(fi, fj, di) = c_cellstatus_mondai
                             End If
                             findex += 1
                             If findex >= ary.Length Then
@@ -328,7 +328,7 @@ Public Class eFile
         Next
         dsu.suuji = suuji_tmp
         dsu.cellstatus = cellstatus_tmp
-        G_zenmen_hyoji = zenmin_hyoji_tmp
+        G_zenmen_hyoji = zenmen_hyoji_tmp
         gcurmen = curmen_tmp
         gidomotomen = idomoto_tmp
         gruiseki_idoryo = piky
@@ -340,7 +340,7 @@ Public Class eFile
         Dim omsg As String = "10,0,0,0,0,0,0,0,0,0,"
         Dim fi, di, fj, nmen As Integer
         nmen = gmensuu + 1
-        omsg &= 1 & c_delimiter
+        omsg &= c_status_now & c_delimiter
         omsg &= dsu.jisuu(0) & c_delimiter
         omsg &= dsu.jisuu(1) & c_delimiter
         omsg &= nmen & c_delimiter
@@ -355,7 +355,7 @@ Public Class eFile
                 For di = 0 To dsu.maxsuu - 1
                     ' Only status-9 cells carry their digit; every other cell becomes an empty
                     ' field.
-                    If dsu.cellstatus(fi, fj, di) = 9 Then
+                    If dsu.cellstatus(fi, fj, di) = c_cellstatus_mondai Then
                         omsg &= dsu.suuji(fi, fj, di) & c_delimiter
                     Else
                         omsg &= c_delimiter
