@@ -115,12 +115,12 @@ Public Class DrawSikaku
         G_zenmen_hyoji = ihyoji
 
         '表示(0:全面 1:1面 2:1面の基準) × 面(0～51) × マス(0～24)
-        ReDim ss(2, 51)
-        ReDim se(2, 51)
-        ReDim sc(2, 51)
-        ReDim suujipos(2, 51, 24, 24)
-        ReDim cellpos(2, 51, 24, 24)
-        ReDim keyctrlpos(2, 51, 24, 24)
+        ReDim ss(2, Cmen_maxsuu)
+        ReDim se(2, Cmen_maxsuu)
+        ReDim sc(2, Cmen_maxsuu)
+        ReDim suujipos(2, Cmen_maxsuu, 24, 24)
+        ReDim cellpos(2, Cmen_maxsuu, 24, 24)
+        ReDim keyctrlpos(2, Cmen_maxsuu, 24, 24)
         ReDim fontsize(2)
         ReDim suujipos_offsetX(2, 1)
         ReDim suujipos_offsetY(2)
@@ -445,7 +445,7 @@ Public Class DrawSikaku
 
         ' In the whole view with too-small cells, digits are not drawn and only the box lines
         ' appear.
-        If G_zenmen_hyoji = 0 And gcellminflg = True Then
+        If G_zenmen_hyoji = c_zenmen_hyoji_zenmen And gcellminflg = True Then
         Else
             drawsuujiall()
         End If
@@ -562,7 +562,7 @@ Public Class DrawSikaku
             If gcellsizechanged(G_zenmen_hyoji) Then Draw()
 
         Else
-            If G_zenmen_hyoji = 1 Then
+            If G_zenmen_hyoji = c_zenmen_hyoji_1men Then
                 drawsuujiall()
                 drawkeisenall(G_zenmen_hyoji)
             End If
@@ -751,9 +751,8 @@ Public Class DrawSikaku
         Dim myfont As Font
         Dim brushidx As Integer
         Dim juufukuchk As Boolean
-        Dim cellstaus As Integer
+        Dim cellstatus As Integer
         Dim Fontwidth As Integer
-        Dim Fontstr As Object
         Dim suuji As Integer
 
         If ix < 0 Or iy < 0 Or ix >= dsu.maxsuu Or iy >= dsu.maxsuu Then
@@ -764,7 +763,7 @@ Public Class DrawSikaku
             Exit Sub   '描画なし
         End If
 
-        If G_zenmen_hyoji = 0 And gcellminflg = True Then
+        If G_zenmen_hyoji = c_zenmen_hyoji_zenmen And gcellminflg = True Then
             Exit Sub
         End If
         myfont = New Font(c_font_arial, fontsize(G_zenmen_hyoji), FontStyle.Bold)
@@ -773,27 +772,27 @@ Public Class DrawSikaku
         Select Case dsu.status
             ' Status 1 or 9 colours each digit by its cell status. Status 0 uses brush 1 for all
             ' digits, and the other listed statuses use the default brush.
-            Case 1, 9
-                cellstaus = dsu.cellstatus(imen, ix, iy)
+            Case c_status_now, c_status_kansei
+                cellstatus = dsu.cellstatus(imen, ix, iy)
 
-                If cellstaus = 1 Then
-                    brushidx = 2        '確定
-                ElseIf cellstaus = 8 Then
-                    brushidx = 1        '仮確定
+                If cellstatus = c_cellstatus_kari Then
+                    brushidx = c_drawBurush_karikakutei        '仮確定
+                ElseIf cellstatus = c_cellstatus_kakutei Then
+                    brushidx = c_drawBrush_kakutei        '確定
                 Else
-                    brushidx = 0        'ノーマル
+                    brushidx = c_drawBrush_def        'ノーマル
                 End If
-            Case 0
-                brushidx = 1
+            Case c_status_mondai
+                brushidx = c_drawBrush_kakutei
             Case 2, 4, 5, 6, 7, 8
-                brushidx = 0
+                brushidx = c_drawBrush_def
         End Select
 
 
         ' Duplicates are marked only for digits not drawn with the default brush.
-        If brushidx <> 0 Then
+        If brushidx <> c_drawBrush_def Then
             juufukuchk = dsu.juufuku(imen, ix, iy)
-            If juufukuchk = True Then brushidx = 3
+            If juufukuchk = True Then brushidx = c_drawBurush_juufuku
         End If
 
         '数を描く
@@ -806,12 +805,10 @@ Public Class DrawSikaku
         End If
 
 
-        Fontstr = myfont
-
         ' Each digit is drawn over a freshly cleared background, so repeated draws do not pile up.
         suujiclear(imen, ix, iy)
 
-        gr.DrawString(dsu.suuji(imen, ix, iy), Fontstr, drawBrush(brushidx), _
+        gr.DrawString(dsu.suuji(imen, ix, iy), myfont, drawBrush(brushidx), _
              suujipos(G_zenmen_hyoji, imen, ix, iy).X + Fontwidth, suujipos(G_zenmen_hyoji, imen, ix, iy).Y, drawFormat)
         myfont.Dispose()
 
@@ -896,7 +893,7 @@ Public Class DrawSikaku
 
     ''' <summary>
     ''' Starts adding a grid next to the grid whose centre is nearest the mouse. No more is added
-    ''' once gmensuu reaches 51, giving at most 52 grids.
+    ''' once gmensuu reaches Cmen_maxsuu, giving at most 52 grids.
     ''' </summary>
     Public Function TsuikaMenDraw(ByVal imousepos As Point) As Boolean
         Dim i As Integer
@@ -907,7 +904,7 @@ Public Class DrawSikaku
         Dim z_imen As Integer
         Dim yamenpos As Point
 
-        If gmensuu >= 51 Then
+        If gmensuu >= Cmen_maxsuu Then
             Return False
         End If
 
@@ -1180,7 +1177,7 @@ Public Class DrawSikaku
 
         If imousedownflg = True Then
             'マウス左キーが押されている場合は面の移動を行う
-            If G_zenmen_hyoji = 1 Then
+            If G_zenmen_hyoji = c_zenmen_hyoji_1men Then
                 ' The offset accumulates from the press point, so dragging right or down moves the
                 ' grids the same way.
                 pi.X = istartpos.X - imousepos.X + gruiseki_idoryo.X
