@@ -374,7 +374,7 @@ Public Class DrawSikaku
         Dim im As Integer
         Dim maxmen As Double
 
-        ' Keeps the previous inside or outside state so that a() can tell whether the highlight
+        ' Keeps the previous inside or outside state so that DrawCursor can tell whether the highlight
         ' needs redrawing.
         gmaeareanai_flg = gareanai_flg
         For im = 0 To gmensuu
@@ -576,7 +576,7 @@ Public Class DrawSikaku
     ''' Updates the cursor highlight. Nothing is redrawn while the pointer stays in the same cell,
     ''' or while it moves outside every grid.
     ''' </summary>
-    Public Sub a(ByVal iprm As Integer)
+    Public Sub DrawCursor(ByVal iprm As Integer)
 
         Dim newcellidx As Point
 
