@@ -91,7 +91,7 @@ Public Class Form_opt
     Public Sub Save()
         ' Record layout: characters 1 to 3 are the cell, line and hint flags as "1" or "0",
         ' followed by 10 spaces. Read takes the same positions in the same order.
-        Dim fs As New FileStream(gp_curdir & "\numplaaid.prm", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
+        Dim fs As New FileStream(gp_curdir & "\" & cfname, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
         Dim sw As New StreamWriter(fs)
         Dim s1, s2, s3 As String
 
@@ -139,7 +139,7 @@ Public Class Form_opt
 
         'パラメーターファイルの読み込み
         Try
-            sr = New System.IO.StreamReader(gp_curdir & "\numplaaid.prm")
+            sr = New System.IO.StreamReader(gp_curdir & "\" & cfname)
             s_mem = sr.ReadToEnd
             sr.Close()
         Catch ex As Exception
