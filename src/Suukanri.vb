@@ -551,18 +551,14 @@ Public Class suukanri
         Dim imen, ix, iy, ino As Integer
         Dim iary_jyouken() As Integer
         Dim iedit_chk As Boolean = False
-        Dim ichk(81) As Boolean
         Dim iloop As Integer = 0
-        Dim idata0 As Object = 0, idata1 As Object = 0, idata2 As Object = 0
-        Dim idata3 As Object = 0, idata4 As Object = 0, idata5 As Object = 0
-        Dim idata6 As Object = 0, idata7 As Object = 0
         Dim icont As Boolean
         Dim istep As Integer
         Dim istep_chk As Boolean
 
         ' A nonzero entry would switch one step off. All entries are zero here, so every step
         ' runs.
-        iary_jyouken = {idata0, idata1, idata2, idata3, idata4, idata5, idata6, idata7, 0}
+        iary_jyouken = {0, 0, 0, 0, 0, 0, 0, 0, 0}
 
         For imen = 0 To gmensuu
             For ix = 0 To gmax_suu - 1
@@ -1098,9 +1094,7 @@ Public Class suukanri
                     For sa = sy + 1 To iposblock(sx) - 1
                         ichk = True
                         For sb = 0 To gmax_suu - 1
-                            Dim xx = gkakutei_suuji(imen, icell_idx(iidx, isuu(sx, sy)).X, icell_idx(iidx, isuu(sx, sy)).Y, sb)
-                            Dim xx2 = gkakutei_suuji(imen, icell_idx(iidx, isuu(sx, sa)).X, icell_idx(iidx, isuu(sx, sa)).Y, sb)
-                            If xx <> xx2 Then
+                            If gkakutei_suuji(imen, icell_idx(iidx, isuu(sx, sy)).X, icell_idx(iidx, isuu(sx, sy)).Y, sb) <> gkakutei_suuji(imen, icell_idx(iidx, isuu(sx, sa)).X, icell_idx(iidx, isuu(sx, sa)).Y, sb) Then
                                 ichk = False
                                 Exit For
                             End If
@@ -1516,10 +1510,8 @@ Public Class suukanri
     ''' </summary>
     Private Function kakutei_edit4(ByVal imen As Integer) As Boolean
         Dim ix, i, iy, j, ip, ino2, ino As Integer
-        Dim icell_lst(81) As Integer
         Dim ipos(gmax_suu) As System.Drawing.Point
         Dim ipos_cnt As Integer
-        Dim ikouho(81) As Boolean
         Dim iseg_suuji(9, 81) As Boolean
         Dim iseg_editcount(9) As Integer
         Dim ichk2, iedit_flg As Boolean

@@ -48,7 +48,7 @@ Public Class U_key
 
 	'*****************************************
 	Private Sub set_btnpos_proc(ByVal ijisuu() As Integer)
-		Dim set_btn As Point, i As Integer, j As Integer
+		Dim i As Integer, j As Integer
 		Dim ip As Integer, jp As Integer, btnsu As Integer
 		Dim maxsu As Integer
 		Dim btnpos(81) As Point

@@ -142,7 +142,6 @@ Public Class eFile
         Dim piky As Point
         Dim fi, di, fj, findex, nmen As Integer
         Dim dj() As Integer
-        Dim msg As String = ""
         Dim sts As Integer
         Dim ary() As String = Split(istr, c_delimiter)
         ReDim dj(2)
